@@ -11,8 +11,16 @@ Imports System.Globalization
 Public Class admin_sitelocations_default
     Inherits System.Web.UI.Page
 
-    Public Sub New()
-        AddHandler RadGrid1.ItemDataBound, AddressOf RadGrid1_ItemDataBound
+    Protected Sub RadGrid1_ItemDataBound(ByVal sender As Object, ByVal e As GridItemEventArgs) Handles RadGrid1.ItemDataBound
+
+        ' Each row's menu items carry that row's SiteID, which RadMenu1_ItemClick reads back.
+        If TypeOf e.Item Is GridDataItem Then
+            Dim menu As RadMenu = CType(e.Item.FindControl("RadMenu1"), RadMenu)
+            For Each item As RadMenuItem In menu.Items(0).Items
+                item.Value = DataBinder.Eval(e.Item.DataItem, "SiteID").ToString()
+            Next
+        End If
+
     End Sub
 
 

@@ -1,4 +1,3 @@
-Imports System.Web
 Imports System.Web.UI
 Imports System.Web.UI.HtmlControls
 Imports Telerik.Web.UI
@@ -13,17 +12,7 @@ Namespace ASP
     <System.Runtime.CompilerServices.CompilerGlobalScope()>
     Public Class admin_sitelocations_default_aspx
         Inherits Global.admin_sitelocations_default
-
-        Protected litHead As WebControls.Literal
-        Protected Head1 As HtmlHead
-        Protected form1 As HtmlForm
-        Protected Image2 As WebControls.Image
-        Protected ADAuthentication As HtmlGenericControl
-        Protected RefreshGridButton As WebControls.LinkButton
-        Protected AddButton As WebControls.LinkButton
-        Protected RefreshTablesButton As WebControls.LinkButton
-        Protected ToggleAPIIDsButton As WebControls.LinkButton
-        Protected GridActions As HtmlGenericControl
+        Implements System.Web.SessionState.IRequiresSessionState
 
         Private Const StyleBlockStart As String =
             vbCrLf &
