@@ -18,10 +18,13 @@ Namespace Telerik.Web.UI
         Inherits Control
     End Class
 
+    ' ScriptManager.RegisterStartupScript writes only where the page holds a ScriptManager.
     Public Class RadScriptManager
-        Inherits Control
+        Inherits ScriptManager
 
-        Public Property AsyncPostBackTimeout As Integer
+        Public Sub New()
+            EnablePartialRendering = False
+        End Sub
     End Class
 
     Public Class AjaxUpdatedControl
