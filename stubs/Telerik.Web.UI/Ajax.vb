@@ -5,7 +5,6 @@
 Namespace Telerik.Web.UI
 
     Public Enum AnimationType
-        None
         OutQuint
     End Enum
 

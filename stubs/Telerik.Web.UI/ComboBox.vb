@@ -27,7 +27,7 @@ Namespace Telerik.Web.UI
         Public Property OnClientSelectedIndexChanging As String
         Public ReadOnly Property Items As New List(Of RadComboBoxItem)()
 
-        Public Property SelectedIndex As Integer
+        Private Property SelectedIndex As Integer
             Get
                 Return If(ViewState("SelectedIndex"), 0)
             End Get

@@ -9,7 +9,6 @@ Namespace Telerik.Web.UI
     End Enum
 
     Public Enum GridKnownFunction
-        NoFilter
         Contains
     End Enum
 
@@ -134,7 +133,6 @@ Namespace Telerik.Web.UI
     ' Client-side settings: kept as set, with nothing in the browser acting on them.
     Public Class GridClientSettings
         Public Enum GridColumnsReorderMethod
-            Swap
             Reorder
         End Enum
 
