@@ -160,6 +160,7 @@ Namespace Telerik.Web.UI
 
         Public Property DataSource As Object
         Public Property Skin As String
+        Public Property AllowSorting As Boolean
         Public Property AutoGenerateColumns As Boolean = True
         Public Property ShowStatusBar As Boolean
         Public Property EnableLinqExpressions As Boolean = True
@@ -184,15 +185,6 @@ Namespace Telerik.Web.UI
             End Get
             Set(value As Boolean)
                 ViewState("AllowPaging") = value
-            End Set
-        End Property
-
-        Public Property AllowSorting As Boolean
-            Get
-                Return If(ViewState("AllowSorting"), False)
-            End Get
-            Set(value As Boolean)
-                ViewState("AllowSorting") = value
             End Set
         End Property
 
