@@ -55,16 +55,16 @@ Namespace Telerik.Web.UI
         ' Every item in document order; a postback names its item by its place in this list.
         Private Function AllItems() As List(Of RadMenuItem)
             Dim all As New List(Of RadMenuItem)()
-            Dim pending As New Stack(Of RadMenuItem)(Enumerable.Reverse(Items))
-            While pending.Count > 0
-                Dim item As RadMenuItem = pending.Pop()
-                all.Add(item)
-                For Each child As RadMenuItem In Enumerable.Reverse(item.Items)
-                    pending.Push(child)
-                Next
-            End While
+            AddItems(Items, all)
             Return all
         End Function
+
+        Private Shared Sub AddItems(group As List(Of RadMenuItem), all As List(Of RadMenuItem))
+            For Each item As RadMenuItem In group
+                all.Add(item)
+                AddItems(item.Items, all)
+            Next
+        End Sub
 
         Public Sub RaisePostBackEvent(eventArgument As String) Implements IPostBackEventHandler.RaisePostBackEvent
             RaiseEvent ItemClick(Me, New RadMenuEventArgs(AllItems()(CInt(eventArgument))))
