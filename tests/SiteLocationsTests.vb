@@ -21,7 +21,6 @@ Public Class SiteLocationsTests
         Return SitePage.Query("SELECT " & field & " FROM SiteLocations WHERE SiteID = @p0", siteID)
     End Function
 
-    ' Job 1
     <Test>
     Public Sub ListShowsEverySiteWithItsFields()
         SitePage.Query("INSERT INTO SiteLocations (SiteLocation, RefreshTables, AgentHeartbeatIssue, AgentHealthTooltip, AgentHeartbeatTime, AgentBuildNo, InstalledOn, DiscoveryDuration, HostHeartbeatDuration, HostHeartbeatInProgress) " &
@@ -49,7 +48,6 @@ Public Class SiteLocationsTests
         Assert.AreEqual("/error/nonsecurityadmin.aspx", New SitePage().Open().Location)
     End Sub
 
-    ' Job 2
     <Test>
     Public Sub EditRedirectsToTheClickedSite()
         SitePage.AddSite("Annex")
@@ -58,7 +56,7 @@ Public Class SiteLocationsTests
         Assert.AreEqual("/admin/sitelocations/edit.aspx?SiteID=" & branch, page.Location)
     End Sub
 
-    ' Job 3: no licence is held, so the click stays on the page.
+    ' No licence is held, so the click stays on the page.
     <Test>
     Public Sub AddStaysOnThePageWithoutALicence()
         Dim page As SitePage = New SitePage().Open().Click("Add Remote Site")
@@ -66,7 +64,6 @@ Public Class SiteLocationsTests
         StringAssert.Contains("Remote Site Locations", page.Html)
     End Sub
 
-    ' Job 4
     <Test>
     Public Sub ClearProgressIndicatorsClearsOnlyThatSite()
         SitePage.Query("INSERT INTO SiteLocations (SiteLocation, RefreshTables, DiscoveryInProgress, PasswordResetInProgress) VALUES ('Annex', TRUE, TRUE, TRUE), ('Branch', TRUE, TRUE, TRUE)")
@@ -76,7 +73,6 @@ Public Class SiteLocationsTests
         StringAssert.DoesNotContain("progress.gif", page.Row("Branch"))
     End Sub
 
-    ' Job 5
     <Test>
     Public Sub RefreshRemoteTablesFlagsOnlyThatSite()
         Dim annex As Integer = SitePage.AddSite("Annex")
@@ -87,7 +83,6 @@ Public Class SiteLocationsTests
         StringAssert.Contains("progress.gif", page.Row("Branch"))
     End Sub
 
-    ' Job 6
     <Test>
     Public Sub DeleteKeepsASiteInUseAndAlerts()
         Dim branch As Integer = SitePage.AddSite("Branch")
@@ -107,7 +102,6 @@ Public Class SiteLocationsTests
         StringAssert.Contains("displayPopupMessage('Site Location Successfully Deleted');", page.Html)
     End Sub
 
-    ' Job 7
     <Test>
     Public Sub AgentInstallerItemOpensTheInstallerWindow()
         SitePage.AddSite("Branch")
@@ -115,7 +109,6 @@ Public Class SiteLocationsTests
         Assert.That(page.Html, Does.Match("CDATA\[\s*OpenAgentInstallerWindow\(\);"))
     End Sub
 
-    ' Job 8
     <Test>
     Public Sub RefreshGridShowsASiteAddedSinceThePageWasDrawn()
         Dim page As SitePage = New SitePage().Open()
@@ -123,7 +116,6 @@ Public Class SiteLocationsTests
         CollectionAssert.AreEqual({"Branch"}, page.Click("Refresh Grid").Sites())
     End Sub
 
-    ' Job 9
     <Test>
     Public Sub RefreshAllRemoteTablesFlagsEverySite()
         SitePage.AddSite("Annex")
@@ -134,7 +126,6 @@ Public Class SiteLocationsTests
         StringAssert.Contains("progress.gif", page.Row("Branch"))
     End Sub
 
-    ' Job 10
     <Test>
     Public Sub ToggleShowsThenHidesTheSiteIDColumn()
         Dim branch As Integer = SitePage.AddSite("Branch")
@@ -144,7 +135,6 @@ Public Class SiteLocationsTests
         StringAssert.DoesNotContain(">SiteID<", page.Click("Toggle Visibility of IDs").Html)
     End Sub
 
-    ' Job 11
     <Test>
     Public Sub PageSizeChoiceIsAppliedSavedAndLoadedByTheNextSession()
         For index As Integer = 1 To 25
