@@ -100,7 +100,7 @@ Public Class admin_sitelocations_default
         GridActionsComboBox.SelectedValue = "Grid Layout Actions..."
 
         Dim s As String = "displayPopupMessage('Grid Settings Successfully Saved.');"
-        ScriptManager.RegisterStartupScript(Me, Me.GetType(), "runJavaScript", s.ToString(), True)
+        ScriptManager.RegisterStartupScript(Me, Me.GetType(), "runJavaScript", s, True)
 
     End Sub
 
@@ -108,7 +108,7 @@ Public Class admin_sitelocations_default
     Protected Sub RadMenu1_ItemClick(ByVal sender As Object, ByVal e As Telerik.Web.UI.RadMenuEventArgs)
 
         Dim itemvalue As String
-        itemvalue = e.Item.Value.ToString()
+        itemvalue = e.Item.Value
         Dim split As String()
         ' Each action reads only the first "¿"-separated field of the item value, which is the
         ' site ID.
@@ -136,14 +136,14 @@ Public Class admin_sitelocations_default
                     Passwordstate.SiteLocation.DeleteSiteLocation(split(0))
                     RadGrid1.Rebind()
                     Dim s As String = "displayPopupMessage('Site Location Successfully Deleted');"
-                    ScriptManager.RegisterStartupScript(Me, Me.GetType(), "runJavaScript", s.ToString(), True)
+                    ScriptManager.RegisterStartupScript(Me, Me.GetType(), "runJavaScript", s, True)
                 End If
 
             Case "View Agent Installer Instructions"
                 ' The installer window gets the site ID through the session, not the query string.
                 Session("SiteID") = split(0)
                 Dim s As String = "OpenAgentInstallerWindow();"
-                ScriptManager.RegisterStartupScript(Me, Me.GetType(), "runJavaScript", s.ToString(), True)
+                ScriptManager.RegisterStartupScript(Me, Me.GetType(), "runJavaScript", s, True)
 
         End Select
 
