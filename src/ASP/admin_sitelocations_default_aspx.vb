@@ -385,7 +385,7 @@ Namespace ASP
             Dim literal As DataBoundLiteralControl = DirectCast(sender, DataBoundLiteralControl)
             ' The literal writes its string into the markup as it stands. For that reason the site
             ' name is HTML-encoded before it goes inside the link.
-            literal.SetDataBoundString(0, Convert.ToString(HttpUtility.HtmlEncode(Eval("SiteLocation")), Globalization.CultureInfo.CurrentCulture))
+            literal.SetDataBoundString(0, HttpUtility.HtmlEncode(Eval("SiteLocation")))
         End Sub
 
         Private Sub SiteLinkButton_DataBinding(sender As Object, e As EventArgs)
@@ -536,8 +536,8 @@ Namespace ASP
         Private Sub InstalledOnLiteral_DataBinding(sender As Object, e As EventArgs)
             Dim literal As DataBoundLiteralControl = DirectCast(sender, DataBoundLiteralControl)
             ' InstalledOn is turned to text and HTML-encoded before it is written. A null value
-            ' makes the ToString call throw rather than render empty.
-            literal.SetDataBoundString(0, Convert.ToString(HttpUtility.HtmlEncode(Eval("InstalledOn").ToString()), Globalization.CultureInfo.CurrentCulture))
+            ' comes as DBNull, whose text is empty.
+            literal.SetDataBoundString(0, HttpUtility.HtmlEncode(Eval("InstalledOn").ToString()))
         End Sub
 
         Private Function BuildInstalledOnColumn() As GridTemplateColumn
